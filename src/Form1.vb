@@ -436,7 +436,7 @@ Public Class Form1
     End Sub
 
     Private Sub CheckBox2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox2.CheckedChanged
-        If CheckBox3.Checked = True Then
+        If CheckBox2.Checked And CheckBox3.Checked = True Then
             CheckBox3.CheckState = CheckState.Unchecked
         End If
         ' TextBox5 is the output extension when compressing and the input extension when
@@ -445,7 +445,7 @@ Public Class Form1
     End Sub
 
     Private Sub CheckBox3_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox3.CheckedChanged
-        If CheckBox2.Checked = True Then
+        If CheckBox3.Checked And CheckBox2.Checked = True Then
             CheckBox2.CheckState = CheckState.Unchecked
         End If
         Label10.Text = "Formato de entrada:"

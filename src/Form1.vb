@@ -106,6 +106,8 @@ Public Class Form1
                                 For Each archivo As String In Directory.GetFiles(TextBox1.Text, Carorigen, SearchOption.TopDirectoryOnly)
                                     ' When bandera is 1 (set by Button5), the remaining files are
                                     ' still looped over but not run, and they get no time.
+                                    ' Handles a Stop! click made while the previous file ran.
+                                    Application.DoEvents()
                                     If bandera = 0 Then
                                         ''''''' ''''''''
                                         Dim infil As New FileInfo(archivo)
@@ -231,6 +233,7 @@ Public Class Form1
                             Try
                                 interr = 0
                                 For Each archivo As String In Directory.GetFiles(TextBox1.Text, Carorigen, SearchOption.TopDirectoryOnly)
+                                    Application.DoEvents()
                                     If bandera = 0 Then
 
                                         Dim infil As New FileInfo(archivo)
@@ -304,6 +307,7 @@ Public Class Form1
                         CheckBox2.Enabled = True
                         CheckBox3.Enabled = True
                         ' Clears a stop request so that the next run starts fresh.
+                        Application.DoEvents()
                         bandera = 0
 
                     Else
@@ -484,7 +488,7 @@ Public Class Form1
     ''' Processes the first subfolder of TextBox1 into TextBox4\1. It then saves "%10%%11%2" and
     ''' restarts the PC so that restarteo handles the next folder.
     ''' </summary>
-    Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) 
         ''trabajar con directorios abajo'''
         Dim txtsalida, txtsalida_del, txtsalida_Test, Rtextbox, txtbat As String
         Dim Carcompresor, comilla, InfileP, OutFileP As String
@@ -565,6 +569,7 @@ Public Class Form1
                             Try
                                 interr = 0
                                 For Each archivo As String In Directory.GetFiles(newdir, Carorigen, SearchOption.TopDirectoryOnly)
+                                    Application.DoEvents()
                                     If bandera = 0 Then
                                         ''''''''''''''''' ''''''''
                                         Dim infil As New FileInfo(archivo)
@@ -677,6 +682,7 @@ Public Class Form1
                             Try
                                 interr = 0
                                 For Each archivo As String In Directory.GetFiles(newdir, Carorigen, SearchOption.TopDirectoryOnly)
+                                    Application.DoEvents()
                                     If bandera = 0 Then
                                         ''''''''''''''''' ''''''''
                                         Dim infil As New FileInfo(archivo)
@@ -756,6 +762,7 @@ Public Class Form1
                         CheckBox2.Enabled = True
                         CheckBox3.Enabled = True
 
+                        Application.DoEvents()
                         bandera = 0
 
                         'a partir de aqui preparacion y inicio de test
@@ -904,6 +911,7 @@ Public Class Form1
                                         Try
                                             interr = 0
                                             For Each archivo As String In Directory.GetFiles(newdir, Carorigen, SearchOption.TopDirectoryOnly)
+                                                Application.DoEvents()
                                                 If bandera = 0 Then
                                                     ''''''''''''''''' ''''''''
                                                     Dim infil As New FileInfo(archivo)
@@ -1010,6 +1018,7 @@ Public Class Form1
                                         Try
                                             interr = 0
                                             For Each archivo As String In Directory.GetFiles(newdir, Carorigen, SearchOption.TopDirectoryOnly)
+                                                Application.DoEvents()
                                                 If bandera = 0 Then
 
                                                     Dim infil As New FileInfo(archivo)
@@ -1120,6 +1129,7 @@ Public Class Form1
                                 CheckBox1.Enabled = True
                                 CheckBox2.Enabled = True
                                 CheckBox3.Enabled = True
+                                Application.DoEvents()
                                 bandera = 0
                             Else
                                 MsgBox("El formato de salida se encuentra en blanco")

@@ -47,6 +47,7 @@ Partial Class Form1
         Me.Button5 = New System.Windows.Forms.Button
         Me.CheckBox4 = New System.Windows.Forms.CheckBox
         Me.Button6 = New System.Windows.Forms.Button
+        Me.Button7 = New System.Windows.Forms.Button
         Me.FontDialog1 = New System.Windows.Forms.FontDialog
         CType(Me.DataGridView1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
@@ -277,12 +278,23 @@ Partial Class Form1
         Me.Button6.Text = "Test!"
         Me.Button6.UseVisualStyleBackColor = True
         '
+        'Button7
+        '
+        Me.Button7.Image = My.Resources.Resources._1RvAoP9eXcSJA4rSwwDA
+        Me.Button7.Location = New System.Drawing.Point(446, 378)
+        Me.Button7.Name = "Button7"
+        Me.Button7.Size = New System.Drawing.Size(90, 43)
+        Me.Button7.TabIndex = 30
+        Me.Button7.Text = "Dirs!"
+        Me.Button7.UseVisualStyleBackColor = True
+        '
         'Form1
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.BackColor = System.Drawing.Color.PaleTurquoise
         Me.ClientSize = New System.Drawing.Size(550, 435)
+        Me.Controls.Add(Me.Button7)
         Me.Controls.Add(Me.Button6)
         Me.Controls.Add(Me.CheckBox4)
         Me.Controls.Add(Me.Button5)
@@ -339,5 +351,6 @@ Partial Class Form1
     Friend WithEvents CheckBox4 As System.Windows.Forms.CheckBox
     Friend WithEvents Button6 As System.Windows.Forms.Button
     Friend WithEvents FontDialog1 As System.Windows.Forms.FontDialog
+    Friend WithEvents Button7 As System.Windows.Forms.Button
 
 End Class

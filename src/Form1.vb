@@ -488,7 +488,7 @@ Public Class Form1
     ''' Processes the first subfolder of TextBox1 into TextBox4\1. It then saves "%10%%11%2" and
     ''' restarts the PC so that restarteo handles the next folder.
     ''' </summary>
-    Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) 
+    Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
         ''trabajar con directorios abajo'''
         Dim txtsalida, txtsalida_del, txtsalida_Test, Rtextbox, txtbat As String
         Dim Carcompresor, comilla, InfileP, OutFileP As String

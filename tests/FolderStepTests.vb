@@ -56,4 +56,17 @@ Public Class FolderStepTests
             Assert.DoesNotContain("%10%", File.ReadAllText(work.C("ult.param.txt")))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub AnEmptyDirFileEndsTheChainWithAPowerOff()
+        Using work As New WorkFolder()
+            File.WriteAllText(work.C("ult.param.txt"), "/data/wav%1%/usr/bin/flac%2%/data/out%3%flac%4%-f %infile -o %outfile%5%%7%%10%%11%2" & vbCrLf)
+            File.WriteAllText(work.C("dir.txt"), "")
+            Dim form As New WindowsApplication1.Form1()
+            form.Show()
+            Assert.Equal({"shutdown.exe /s"}, work.ShutdownRequests(1))
+            Assert.DoesNotContain("%10%", File.ReadAllText(work.C("ult.param.txt")))
+            form.Close()
+        End Using
+    End Sub
 End Class

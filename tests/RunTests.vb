@@ -38,8 +38,9 @@ Public Class RunTests
         Using work As New WorkFolder()
             Dim output As String = work.Folder("out")
             Dim form = Run(work.Folder("wav", "a.wav", "b.wav"), output, "-f %infile -o %outfile", True)
-            Assert.Equal("comprime", File.ReadAllLines(work.C("Resultados.txt"))(0))
-            AssertListed(File.ReadAllLines(work.C("Resultados.txt")), form, output, "a.flac", "b.flac")
+            Dim results As String() = File.ReadAllLines(work.C("Resultados.txt"))
+            Assert.Equal("comprime", results(0))
+            AssertListed(results, form, output, "a.flac", "b.flac")
             form.Close()
         End Using
     End Sub
@@ -51,8 +52,9 @@ Public Class RunTests
             Run(work.Folder("wav", "a.wav", "b.wav"), flacs, "-f %infile -o %outfile", True).Close()
             Dim output As String = work.Folder("back")
             Dim form = Run(flacs, output, "-d -f %infile -o %outfile", False)
-            Assert.Equal("descomprime", File.ReadAllLines(work.C("Resultados.txt"))(0))
-            AssertListed(File.ReadAllLines(work.C("Resultados.txt")), form, output, "a.wav", "b.wav")
+            Dim results As String() = File.ReadAllLines(work.C("Resultados.txt"))
+            Assert.Equal("descomprime", results(0))
+            AssertListed(results, form, output, "a.wav", "b.wav")
             Assert.Equal(File.ReadAllBytes(Path.Combine(work.Root, "wav", "a.wav")), File.ReadAllBytes(Path.Combine(output, "a.wav")))
             form.Close()
         End Using

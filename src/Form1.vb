@@ -30,8 +30,10 @@ Public Class Form1
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         OpenFileDialog1.InitialDirectory = TextBox2.Text
-        OpenFileDialog1.ShowDialog()
-        TextBox2.Text = OpenFileDialog1.FileName.ToString
+        ' A cancelled dialog leaves the current codec in place.
+        If OpenFileDialog1.ShowDialog() = DialogResult.OK Then
+            TextBox2.Text = OpenFileDialog1.FileName.ToString
+        End If
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
@@ -44,8 +46,8 @@ Public Class Form1
         Dim Ejecutores As String()
         Dim patdirsa As String
 
-        ' ReDim (200) gives indices 0 to 200, so there are 201 time slots. A 202nd file throws
-        ' inside the loop, and the empty Catch ends the runs with no message.
+        ' ReDim (200) gives indices 0 to 200, so there are 201 time slots to start with. The loops
+        ' grow the array when there are more files.
         ReDim Ejecutores(200)
         interr = 0
         If TextBox1.Text <> "" Then
@@ -160,12 +162,14 @@ Public Class Form1
                                         ' ElapsedMilliseconds / 1000 gives seconds, e.g. 2350 ms
                                         ' becomes 2.35. ToString uses the current culture's
                                         ' decimal separator.
+                                        If interr > UBound(Ejecutores) Then ReDim Preserve Ejecutores(interr)
                                         Ejecutores(interr) = (calculo / 1000).ToString
                                         interr = interr + 1
                                     End If
                                 Next
                             Catch ex As Exception
-
+                                MsgBox("hay error con la ejecucion de los ficheros")
+                                MsgBox(ex.Message.ToString)
                             End Try
 
                             ''''''''''''''''rellenamos el datagrid y el fichero de resultados''''''''''''''''''''''''''''''
@@ -173,34 +177,36 @@ Public Class Form1
                                 interr = 0
                                 ' C:\Resultados.txt is overwritten on every run and holds one line
                                 ' per output file: name, size, extension and time.
-                                Dim fso As New StreamWriter("C:\Resultados.txt", False, Encoding.GetEncoding(437))
+                                Using fso As New StreamWriter("C:\Resultados.txt", False, Encoding.GetEncoding(437))
 
-                                If CheckBox2.Checked = True Then
-                                    fso.WriteLine("comprime")
-                                    fso.WriteLine("--------")
-                                End If
+                                    If CheckBox2.Checked = True Then
+                                        fso.WriteLine("comprime")
+                                        fso.WriteLine("--------")
+                                    End If
 
-                                ' Lists the output folder rather than the inputs, so the sizes
-                                ' shown are those of the files the codec wrote.
-                                For Each archsal As String In Directory.GetFiles(TextBox4.Text, Carsalida, SearchOption.TopDirectoryOnly)
-                                    Dim infil As New FileInfo(archsal)
-                                    Dim fila As New DataGridViewRow
-                                    Dim Inforesult As String()
-                                    ' Times are matched to output files by position. Row N gets
-                                    ' the time of the Nth run only if the output folder holds
-                                    ' exactly one file per input, listed in the same order. Extra
-                                    ' output files get an empty time cell.
-                                    Inforesult = New String() {infil.Name.ToString, infil.Length.ToString, infil.Extension.ToString, Ejecutores(interr)}
-                                    ''des salida en el datagrid
-                                    DataGridView1.Rows.Add(Inforesult)
-                                    ''des salida al archivo .txt
-                                    fso.WriteLine(infil.Name.ToString & "," & infil.Length.ToString & "," & infil.Extension.ToString & "," & Ejecutores(interr))
-                                    interr = interr + 1
-                                Next
-                                fso.Flush()
-                                fso.Close()
+                                    ' Lists the output folder rather than the inputs, so the sizes
+                                    ' shown are those of the files the codec wrote.
+                                    For Each archsal As String In Directory.GetFiles(TextBox4.Text, Carsalida, SearchOption.TopDirectoryOnly)
+                                        Dim infil As New FileInfo(archsal)
+                                        Dim fila As New DataGridViewRow
+                                        Dim Inforesult As String()
+                                        ' Times are matched to output files by position. Row N gets
+                                        ' the time of the Nth run only if the output folder holds
+                                        ' exactly one file per input, listed in the same order. Extra
+                                        ' output files get an empty time cell.
+                                        If interr > UBound(Ejecutores) Then ReDim Preserve Ejecutores(interr)
+                                        Inforesult = New String() {infil.Name.ToString, infil.Length.ToString, infil.Extension.ToString, Ejecutores(interr)}
+                                        ''des salida en el datagrid
+                                        DataGridView1.Rows.Add(Inforesult)
+                                        ''des salida al archivo .txt
+                                        fso.WriteLine(infil.Name.ToString & "," & infil.Length.ToString & "," & infil.Extension.ToString & "," & Ejecutores(interr))
+                                        interr = interr + 1
+                                    Next
+                                    fso.Flush()
+                                    fso.Close()
+                                End Using
                             Catch ex As Exception
-
+                                MsgBox("hay error con el guardado")
                             End Try
                         End If
 
@@ -262,39 +268,43 @@ Public Class Form1
                                         WSshell.Run("C:\puntobats\Test.bat", 7, 1)
                                         Timetotal.Stop()
                                         Dim calculo As Double = Timetotal.ElapsedMilliseconds
+                                        If interr > UBound(Ejecutores) Then ReDim Preserve Ejecutores(interr)
                                         Ejecutores(interr) = (calculo / 1000).ToString
                                         interr = interr + 1
                                     End If
                                 Next
                             Catch ex As Exception
-
+                                MsgBox("hay error con la ejecucion de los ficheros")
+                                MsgBox(ex.Message.ToString)
                             End Try
 
 
                             ''''''''''''''''''''''rellenamos el datagrid y el fichero de resultados
                             Try
                                 interr = 0
-                                Dim fso As New StreamWriter("C:\Resultados.txt", False, Encoding.GetEncoding(437))
-                                If CheckBox3.Checked = True Then
-                                    fso.WriteLine("descomprime")
-                                    fso.WriteLine("--------")
-                                End If
+                                Using fso As New StreamWriter("C:\Resultados.txt", False, Encoding.GetEncoding(437))
+                                    If CheckBox3.Checked = True Then
+                                        fso.WriteLine("descomprime")
+                                        fso.WriteLine("--------")
+                                    End If
 
-                                For Each archsal As String In Directory.GetFiles(TextBox4.Text, Carsalida, SearchOption.TopDirectoryOnly)
-                                    Dim infil As New FileInfo(archsal)
-                                    Dim fila As New DataGridViewRow
-                                    Dim Inforesult As String()
-                                    Inforesult = New String() {infil.Name.ToString, infil.Length.ToString, infil.Extension.ToString, Ejecutores(interr)}
-                                    ''salida en el datagrid
-                                    DataGridView1.Rows.Add(Inforesult)
-                                    ''salida en el archivo de resultados
-                                    fso.WriteLine(infil.Name.ToString & "," & infil.Length.ToString & "," & infil.Extension.ToString & "," & Ejecutores(interr))
-                                    interr = interr + 1
-                                Next
-                                fso.Flush()
-                                fso.Close()
+                                    For Each archsal As String In Directory.GetFiles(TextBox4.Text, Carsalida, SearchOption.TopDirectoryOnly)
+                                        Dim infil As New FileInfo(archsal)
+                                        Dim fila As New DataGridViewRow
+                                        Dim Inforesult As String()
+                                        If interr > UBound(Ejecutores) Then ReDim Preserve Ejecutores(interr)
+                                        Inforesult = New String() {infil.Name.ToString, infil.Length.ToString, infil.Extension.ToString, Ejecutores(interr)}
+                                        ''salida en el datagrid
+                                        DataGridView1.Rows.Add(Inforesult)
+                                        ''salida en el archivo de resultados
+                                        fso.WriteLine(infil.Name.ToString & "," & infil.Length.ToString & "," & infil.Extension.ToString & "," & Ejecutores(interr))
+                                        interr = interr + 1
+                                    Next
+                                    fso.Flush()
+                                    fso.Close()
+                                End Using
                             Catch ex As Exception
-
+                                MsgBox("hay error con el guardado")
                             End Try
                         End If
                         Button1.Enabled = True
@@ -552,8 +562,8 @@ Public Class Form1
                             Dim primerdir As Boolean = False
                             ' Every nested folder is listed, but only the first one is kept and
                             ' recorded in C:\dir.txt as the chain's position. If there are no
-                            ' subfolders, newdir stays Nothing, GetFiles throws, and the empty
-                            ' Catch skips the runs.
+                            ' subfolders, newdir stays Nothing, GetFiles throws, and the Catch
+                            ' shows the error and skips the runs.
                             For Each directorio As String In My.Computer.FileSystem.GetDirectories(TextBox1.Text, FileIO.SearchOption.SearchAllSubDirectories)
                                 If primerdir = False Then
                                     buscardir.WriteLine(directorio)
@@ -598,6 +608,7 @@ Public Class Form1
                                         WSshell.Run("C:\puntobats\Test.bat", 7, 1)
                                         Timetotal.Stop()
                                         Dim calculo As Double = Timetotal.ElapsedMilliseconds
+                                        If interr > UBound(Ejecutores) Then ReDim Preserve Ejecutores(interr)
                                         Ejecutores(interr) = (calculo / 1000).ToString
                                         interr = interr + 1
                                         WSshell = Nothing
@@ -605,6 +616,8 @@ Public Class Form1
                                 Next
 
                             Catch ex As Exception
+                                MsgBox("hay error con la ejecucion de los ficheros")
+                                MsgBox(ex.Message.ToString)
                             End Try
 
 
@@ -612,30 +625,33 @@ Public Class Form1
                             Try
                                 interr = 0
                                 Dim resultadostra As String() = New String() {"C:\Resultados\comprime ", Now.TimeOfDay.Hours.ToString, "-", Now.TimeOfDay.Minutes.ToString, "-", Now.TimeOfDay.Seconds.ToString, ".txt"}
-                                Dim fso As New StreamWriter(String.Concat(resultadostra), False, Encoding.GetEncoding(437))
+                                Using fso As New StreamWriter(String.Concat(resultadostra), False, Encoding.GetEncoding(437))
 
-                                If CheckBox2.Checked = True Then
-                                    fso.WriteLine("--------")
-                                    fso.WriteLine("comprime")
-                                    fso.WriteLine("--------")
-                                    fso.WriteLine(newdir)
-                                    fso.WriteLine("--------")
-                                End If
+                                    If CheckBox2.Checked = True Then
+                                        fso.WriteLine("--------")
+                                        fso.WriteLine("comprime")
+                                        fso.WriteLine("--------")
+                                        fso.WriteLine(newdir)
+                                        fso.WriteLine("--------")
+                                    End If
 
-                                For Each archsal As String In Directory.GetFiles(TextBox4.Text & "\" & contsal, Carsalida, SearchOption.TopDirectoryOnly)
-                                    Dim infil As New FileInfo(archsal)
-                                    Dim fila As New DataGridViewRow
-                                    Dim Inforesult As String()
-                                    Inforesult = New String() {infil.Name.ToString, infil.Length.ToString, infil.Extension.ToString, Ejecutores(interr)}
-                                    ''des salida en el datagrid
-                                    DataGridView1.Rows.Add(Inforesult)
-                                    ''des salida al archivo .txt
-                                    fso.WriteLine(infil.Name.ToString & "," & infil.Length.ToString & "," & infil.Extension.ToString & "," & Ejecutores(interr))
-                                    interr = interr + 1
-                                Next
-                                fso.Close()
+                                    For Each archsal As String In Directory.GetFiles(TextBox4.Text & "\" & contsal, Carsalida, SearchOption.TopDirectoryOnly)
+                                        Dim infil As New FileInfo(archsal)
+                                        Dim fila As New DataGridViewRow
+                                        Dim Inforesult As String()
+                                        If interr > UBound(Ejecutores) Then ReDim Preserve Ejecutores(interr)
+                                        Inforesult = New String() {infil.Name.ToString, infil.Length.ToString, infil.Extension.ToString, Ejecutores(interr)}
+                                        ''des salida en el datagrid
+                                        DataGridView1.Rows.Add(Inforesult)
+                                        ''des salida al archivo .txt
+                                        fso.WriteLine(infil.Name.ToString & "," & infil.Length.ToString & "," & infil.Extension.ToString & "," & Ejecutores(interr))
+                                        interr = interr + 1
+                                    Next
+                                    fso.Close()
+                                End Using
 
                             Catch ex As Exception
+                                MsgBox("hay error con el guardado")
                             End Try
                         End If
 
@@ -711,13 +727,15 @@ Public Class Form1
                                         WSshell.Run("C:\puntobats\Test.bat", 7, 1)
                                         Timetotal.Stop()
                                         Dim calculo As Double = Timetotal.ElapsedMilliseconds
+                                        If interr > UBound(Ejecutores) Then ReDim Preserve Ejecutores(interr)
                                         Ejecutores(interr) = (calculo / 1000).ToString
                                         interr = interr + 1
                                         WSshell = Nothing
                                     End If
                                 Next
                             Catch ex As Exception
-
+                                MsgBox("hay error con la ejecucion de los ficheros")
+                                MsgBox(ex.Message.ToString)
                             End Try
 
 
@@ -725,29 +743,31 @@ Public Class Form1
                             Try
                                 interr = 0
                                 Dim resultadostra As String() = New String() {"C:\Resultados\" & "descomprime ", Now.TimeOfDay.Hours.ToString, "-", Now.TimeOfDay.Minutes.ToString, "-", Now.TimeOfDay.Seconds.ToString, ".txt"}
-                                Dim fso As New StreamWriter(String.Concat(resultadostra), False, Encoding.GetEncoding(437))
-                                If CheckBox3.Checked = True Then
-                                    fso.WriteLine("--------")
-                                    fso.WriteLine("descomprime")
-                                    fso.WriteLine("--------")
-                                    fso.WriteLine(newdir)
-                                    fso.WriteLine("--------")
-                                End If
+                                Using fso As New StreamWriter(String.Concat(resultadostra), False, Encoding.GetEncoding(437))
+                                    If CheckBox3.Checked = True Then
+                                        fso.WriteLine("--------")
+                                        fso.WriteLine("descomprime")
+                                        fso.WriteLine("--------")
+                                        fso.WriteLine(newdir)
+                                        fso.WriteLine("--------")
+                                    End If
 
-                                For Each archsal As String In Directory.GetFiles(TextBox4.Text & "\" & contsal, Carsalida, SearchOption.TopDirectoryOnly)
-                                    Dim infil As New FileInfo(archsal)
-                                    Dim fila As New DataGridViewRow
-                                    Dim Inforesult As String()
-                                    Inforesult = New String() {infil.Name.ToString, infil.Length.ToString, infil.Extension.ToString, Ejecutores(interr)}
-                                    ''salida en el datagrid
-                                    DataGridView1.Rows.Add(Inforesult)
-                                    ''salida en el archivo de resultados
-                                    fso.WriteLine(infil.Name.ToString & "," & infil.Length.ToString & "," & infil.Extension.ToString & "," & Ejecutores(interr))
-                                    interr = interr + 1
-                                Next
-                                fso.Close()
+                                    For Each archsal As String In Directory.GetFiles(TextBox4.Text & "\" & contsal, Carsalida, SearchOption.TopDirectoryOnly)
+                                        Dim infil As New FileInfo(archsal)
+                                        Dim fila As New DataGridViewRow
+                                        Dim Inforesult As String()
+                                        If interr > UBound(Ejecutores) Then ReDim Preserve Ejecutores(interr)
+                                        Inforesult = New String() {infil.Name.ToString, infil.Length.ToString, infil.Extension.ToString, Ejecutores(interr)}
+                                        ''salida en el datagrid
+                                        DataGridView1.Rows.Add(Inforesult)
+                                        ''salida en el archivo de resultados
+                                        fso.WriteLine(infil.Name.ToString & "," & infil.Length.ToString & "," & infil.Extension.ToString & "," & Ejecutores(interr))
+                                        interr = interr + 1
+                                    Next
+                                    fso.Close()
+                                End Using
                             Catch ex As Exception
-
+                                MsgBox("hay error con el guardado")
                             End Try
                         End If
 
@@ -940,14 +960,13 @@ Public Class Form1
                                                     WSshell.Run("C:\puntobats\Test.bat", 7, 1)
                                                     Timetotal.Stop()
                                                     Dim calculo As Double = Timetotal.ElapsedMilliseconds
+                                                    If interr > UBound(Ejecutores) Then ReDim Preserve Ejecutores(interr)
                                                     Ejecutores(interr) = (calculo / 1000).ToString
                                                     interr = interr + 1
                                                     WSshell = Nothing
                                                 End If
                                             Next
                                         Catch ex As Exception
-                                            ' These are the only error messages for the runs; the
-                                            ' other run loops swallow exceptions silently.
                                             MsgBox("hay error con la ejecucion de los ficheros")
                                             MsgBox(ex.Message.ToString)
                                         End Try
@@ -959,31 +978,33 @@ Public Class Form1
                                             ' same second on another day overwrites it, and
                                             ' C:\Resultados must already exist.
                                             Dim resultadostra As String() = New String() {"C:\Resultados\comprime ", Now.TimeOfDay.Hours.ToString, "-", Now.TimeOfDay.Minutes.ToString, "-", Now.TimeOfDay.Seconds.ToString, ".txt"}
-                                            Dim fso As New StreamWriter(String.Concat(resultadostra), False, Encoding.GetEncoding(437))
+                                            Using fso As New StreamWriter(String.Concat(resultadostra), False, Encoding.GetEncoding(437))
 
-                                            If CheckBox2.Checked = True Then
-                                                fso.WriteLine("--------")
-                                                fso.WriteLine("comprime")
-                                                fso.WriteLine("--------")
-                                                fso.WriteLine(newdir)
-                                                fso.WriteLine("--------")
-                                            End If
+                                                If CheckBox2.Checked = True Then
+                                                    fso.WriteLine("--------")
+                                                    fso.WriteLine("comprime")
+                                                    fso.WriteLine("--------")
+                                                    fso.WriteLine(newdir)
+                                                    fso.WriteLine("--------")
+                                                End If
 
-                                            ' TextBox4\contsal has to exist before the codec runs.
-                                            ' Otherwise GetFiles throws and only the save-error
-                                            ' message is shown.
-                                            For Each archsal As String In Directory.GetFiles(TextBox4.Text & "\" & contsal, Carsalida, SearchOption.TopDirectoryOnly)
-                                                Dim infil As New FileInfo(archsal)
-                                                Dim fila As New DataGridViewRow
-                                                Dim Inforesult As String()
-                                                Inforesult = New String() {infil.Name.ToString, infil.Length.ToString, infil.Extension.ToString, Ejecutores(interr)}
-                                                ''des salida en el datagrid
-                                                DataGridView1.Rows.Add(Inforesult)
-                                                ''des salida al archivo .txt
-                                                fso.WriteLine(infil.Name.ToString & "," & infil.Length.ToString & "," & infil.Extension.ToString & "," & Ejecutores(interr))
-                                                interr = interr + 1
-                                            Next
-                                            fso.Close()
+                                                ' TextBox4\contsal has to exist before the codec runs.
+                                                ' Otherwise GetFiles throws and only the save-error
+                                                ' message is shown.
+                                                For Each archsal As String In Directory.GetFiles(TextBox4.Text & "\" & contsal, Carsalida, SearchOption.TopDirectoryOnly)
+                                                    Dim infil As New FileInfo(archsal)
+                                                    Dim fila As New DataGridViewRow
+                                                    Dim Inforesult As String()
+                                                    If interr > UBound(Ejecutores) Then ReDim Preserve Ejecutores(interr)
+                                                    Inforesult = New String() {infil.Name.ToString, infil.Length.ToString, infil.Extension.ToString, Ejecutores(interr)}
+                                                    ''des salida en el datagrid
+                                                    DataGridView1.Rows.Add(Inforesult)
+                                                    ''des salida al archivo .txt
+                                                    fso.WriteLine(infil.Name.ToString & "," & infil.Length.ToString & "," & infil.Extension.ToString & "," & Ejecutores(interr))
+                                                    interr = interr + 1
+                                                Next
+                                                fso.Close()
+                                            End Using
                                         Catch ex As Exception
                                             MsgBox("hay error con el guardado")
                                         End Try
@@ -1045,41 +1066,46 @@ Public Class Form1
                                                     WSshell.Run("C:\puntobats\Test.bat", 7, 1)
                                                     Timetotal.Stop()
                                                     Dim calculo As Double = Timetotal.ElapsedMilliseconds
+                                                    If interr > UBound(Ejecutores) Then ReDim Preserve Ejecutores(interr)
                                                     Ejecutores(interr) = (calculo / 1000).ToString
                                                     interr = interr + 1
                                                     WSshell = Nothing
                                                 End If
                                             Next
                                         Catch ex As Exception
+                                            MsgBox("hay error con la ejecucion de los ficheros")
+                                            MsgBox(ex.Message.ToString)
                                         End Try
 
                                         ' ''''''''''''''' '' '' '' ''''''''''
                                         Try
                                             interr = 0
                                             Dim resultadostra As String() = New String() {"C:\Resultados\" & "descomprime ", Now.TimeOfDay.Hours.ToString, "-", Now.TimeOfDay.Minutes.ToString, "-", Now.TimeOfDay.Seconds.ToString, ".txt"}
-                                            Dim fso As New StreamWriter(String.Concat(resultadostra), False, Encoding.GetEncoding(437))
-                                            If CheckBox3.Checked = True Then
-                                                fso.WriteLine("--------")
-                                                fso.WriteLine("descomprime")
-                                                fso.WriteLine("--------")
-                                                fso.WriteLine(newdir)
-                                                fso.WriteLine("--------")
-                                            End If
+                                            Using fso As New StreamWriter(String.Concat(resultadostra), False, Encoding.GetEncoding(437))
+                                                If CheckBox3.Checked = True Then
+                                                    fso.WriteLine("--------")
+                                                    fso.WriteLine("descomprime")
+                                                    fso.WriteLine("--------")
+                                                    fso.WriteLine(newdir)
+                                                    fso.WriteLine("--------")
+                                                End If
 
-                                            For Each archsal As String In Directory.GetFiles(TextBox4.Text & "\" & contsal, Carsalida, SearchOption.TopDirectoryOnly)
-                                                Dim infil As New FileInfo(archsal)
-                                                Dim fila As New DataGridViewRow
-                                                Dim Inforesult As String()
-                                                Inforesult = New String() {infil.Name.ToString, infil.Length.ToString, infil.Extension.ToString, Ejecutores(interr)}
-                                                ''salida en el datagrid
-                                                DataGridView1.Rows.Add(Inforesult)
-                                                ''salida en el archivo de resultados
-                                                fso.WriteLine(infil.Name.ToString & "," & infil.Length.ToString & "," & infil.Extension.ToString & "," & Ejecutores(interr))
-                                                interr = interr + 1
-                                            Next
-                                            fso.Close()
+                                                For Each archsal As String In Directory.GetFiles(TextBox4.Text & "\" & contsal, Carsalida, SearchOption.TopDirectoryOnly)
+                                                    Dim infil As New FileInfo(archsal)
+                                                    Dim fila As New DataGridViewRow
+                                                    Dim Inforesult As String()
+                                                    If interr > UBound(Ejecutores) Then ReDim Preserve Ejecutores(interr)
+                                                    Inforesult = New String() {infil.Name.ToString, infil.Length.ToString, infil.Extension.ToString, Ejecutores(interr)}
+                                                    ''salida en el datagrid
+                                                    DataGridView1.Rows.Add(Inforesult)
+                                                    ''salida en el archivo de resultados
+                                                    fso.WriteLine(infil.Name.ToString & "," & infil.Length.ToString & "," & infil.Extension.ToString & "," & Ejecutores(interr))
+                                                    interr = interr + 1
+                                                Next
+                                                fso.Close()
+                                            End Using
                                         Catch ex As Exception
-
+                                            MsgBox("hay error con el guardado")
                                         End Try
                                     End If
 

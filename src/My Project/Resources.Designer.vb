@@ -1,7 +1,7 @@
 Namespace My.Resources
 
     ''' <summary>
-    ''' The project's resources. The art of the Run!, Stop! and Test! buttons is missing, so their
+    ''' The project's resources. The art of the Run!, Stop!, Test! and Dirs! buttons is missing, so their
     ''' image is a blank placeholder.
     ''' </summary>
     Friend Module Resources

@@ -375,13 +375,13 @@ Public Class Form1
     End Sub
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-        Dim punt1, punt2, punt3, punt4, punt5, punt6 As Integer
+        Dim punt1, punt2, punt3, punt4, punt5, punt11 As Integer
         punt1 = 0
-        punt4 = 0
-        punt3 = 0
         punt2 = 0
+        punt3 = 0
+        punt4 = 0
         punt5 = 0
-        punt6 = 0
+        punt11 = 0
         guar10 = ""
         ' Four columns match the four values in each result row.
         DataGridView1.ColumnCount = 4
@@ -413,11 +413,11 @@ Public Class Form1
             ' returns -1 and the Substring calls below throw. Because the flags are found anywhere
             ' in the line, no field may contain "%6%" to "%9%".
             punt1 = symbolos.IndexOf("%1%")
-            punt4 = symbolos.IndexOf("%2%")
+            punt2 = symbolos.IndexOf("%2%")
             punt3 = symbolos.IndexOf("%3%")
-            punt2 = symbolos.IndexOf("%4%")
+            punt4 = symbolos.IndexOf("%4%")
             punt5 = symbolos.IndexOf("%5%")
-            punt6 = symbolos.IndexOf("%11%")
+            punt11 = symbolos.IndexOf("%11%")
             If symbolos.IndexOf("%6%") <> -1 Then
                 CheckBox1.CheckState = CheckState.Checked
             End If
@@ -431,18 +431,18 @@ Public Class Form1
                 CheckBox4.CheckState = CheckState.Checked
             End If
             ' Each marker is three characters long. For "D:\wav%1%C:\x.exe%2%...", punt1 = 6, the
-            ' codec text starts at 9, punt4 = 17, and its length is 17 - 6 - 3 = 8.
+            ' codec text starts at 9, punt2 = 17, and its length is 17 - 6 - 3 = 8.
             TextBox1.Text = symbolos.Substring(0, punt1)
-            TextBox2.Text = symbolos.Substring(punt1 + 3, punt4 - punt1 - 3)
-            TextBox4.Text = symbolos.Substring(punt4 + 3, punt3 - punt4 - 3)
-            TextBox5.Text = symbolos.Substring(punt3 + 3, punt2 - punt3 - 3)
-            TextBox3.Text = symbolos.Substring(punt2 + 3, punt5 - punt2 - 3)
+            TextBox2.Text = symbolos.Substring(punt1 + 3, punt2 - punt1 - 3)
+            TextBox4.Text = symbolos.Substring(punt2 + 3, punt3 - punt2 - 3)
+            TextBox5.Text = symbolos.Substring(punt3 + 3, punt4 - punt3 - 3)
+            TextBox3.Text = symbolos.Substring(punt4 + 3, punt5 - punt4 - 3)
             ' "%10%" is present only while a folder-by-folder chain is under way. Calling
             ' restarteo here continues that chain on this start.
             If symbolos.IndexOf("%10%") <> -1 Then
                 ' "%11%" is four characters long, so the rest of the line is the subfolder number,
                 ' e.g. "3" from "...%10%%11%3".
-                contsal = symbolos.Substring(punt6 + 4)
+                contsal = symbolos.Substring(punt11 + 4)
                 restarteo()
             End If
 

@@ -350,26 +350,26 @@ Public Class Form1
     ''' for pause, compress, decompress and delete output.
     ''' </summary>
     Private Sub Form1_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        Dim txtisch, txtispg, txtidspg, txtimps As String
-        txtisch = ""
-        txtispg = ""
-        txtidspg = ""
-        txtimps = ""
+        Dim txtpausa, txtcomprime, txtdescomprime, txtdelsalida As String
+        txtpausa = ""
+        txtcomprime = ""
+        txtdescomprime = ""
+        txtdelsalida = ""
         If CheckBox1.Checked Then
-            txtisch = "%6%"
+            txtpausa = "%6%"
         End If
         If CheckBox2.Checked Then
-            txtispg = "%7%"
+            txtcomprime = "%7%"
         End If
         If CheckBox3.Checked Then
-            txtidspg = "%8%"
+            txtdescomprime = "%8%"
         End If
         If CheckBox4.Checked Then
-            txtimps = "%9%"
+            txtdelsalida = "%9%"
         End If
 
         Dim fs As New StreamWriter("C:\ult.param.txt", False, Encoding.GetEncoding(437))
-        fs.WriteLine(TextBox1.Text & "%1%" & TextBox2.Text & "%2%" & TextBox4.Text & "%3%" & TextBox5.Text & "%4%" & TextBox3.Text & "%5%" & txtisch & txtispg & txtidspg & txtimps & guar10)
+        fs.WriteLine(TextBox1.Text & "%1%" & TextBox2.Text & "%2%" & TextBox4.Text & "%3%" & TextBox5.Text & "%4%" & TextBox3.Text & "%5%" & txtpausa & txtcomprime & txtdescomprime & txtdelsalida & guar10)
         fs.Flush()
         fs.Close()
     End Sub
@@ -786,22 +786,22 @@ Public Class Form1
                         bandera = 0
 
                         'a partir de aqui preparacion y inicio de test
-                        Dim txtisch, txtispg, txtidspg, txtimps As String
-                        txtisch = ""
-                        txtispg = ""
-                        txtidspg = ""
-                        txtimps = ""
+                        Dim txtpausa, txtcomprime, txtdescomprime, txtdelsalida As String
+                        txtpausa = ""
+                        txtcomprime = ""
+                        txtdescomprime = ""
+                        txtdelsalida = ""
                         If CheckBox1.Checked Then
-                            txtisch = "%6%"
+                            txtpausa = "%6%"
                         End If
                         If CheckBox2.Checked Then
-                            txtispg = "%7%"
+                            txtcomprime = "%7%"
                         End If
                         If CheckBox3.Checked Then
-                            txtidspg = "%8%"
+                            txtdescomprime = "%8%"
                         End If
                         If CheckBox4.Checked Then
-                            txtimps = "%9%"
+                            txtdelsalida = "%9%"
                         End If
 
                         Dim fsparam As New StreamWriter("C:\ult.param.txt", False, Encoding.GetEncoding(437))
@@ -809,7 +809,7 @@ Public Class Form1
                         ' contsal is converted to a number for the addition. With contsal = "1"
                         ' the line ends in "%10%%11%2", which is the subfolder the next folder
                         ' step writes to.
-                        fsparam.WriteLine(TextBox1.Text & "%1%" & TextBox2.Text & "%2%" & TextBox4.Text & "%3%" & TextBox5.Text & "%4%" & TextBox3.Text & "%5%" & txtisch & txtispg & txtidspg & txtimps & "%10%%11%" & contsal + 1)
+                        fsparam.WriteLine(TextBox1.Text & "%1%" & TextBox2.Text & "%2%" & TextBox4.Text & "%3%" & TextBox5.Text & "%4%" & TextBox3.Text & "%5%" & txtpausa & txtcomprime & txtdescomprime & txtdelsalida & "%10%%11%" & contsal + 1)
                         fsparam.Flush()
                         fsparam.Close()
                         guar10 = "%10%%11%" & CStr(contsal + 1)
@@ -1109,29 +1109,29 @@ Public Class Form1
                                         End Try
                                     End If
 
-                                    Dim txtisch, txtispg, txtidspg, txtimps As String
-                                    txtisch = ""
-                                    txtispg = ""
-                                    txtidspg = ""
-                                    txtimps = ""
+                                    Dim txtpausa, txtcomprime, txtdescomprime, txtdelsalida As String
+                                    txtpausa = ""
+                                    txtcomprime = ""
+                                    txtdescomprime = ""
+                                    txtdelsalida = ""
                                     If CheckBox1.Checked Then
-                                        txtisch = "%6%"
+                                        txtpausa = "%6%"
                                     End If
                                     If CheckBox2.Checked Then
-                                        txtispg = "%7%"
+                                        txtcomprime = "%7%"
                                     End If
                                     If CheckBox3.Checked Then
-                                        txtidspg = "%8%"
+                                        txtdescomprime = "%8%"
                                     End If
                                     If CheckBox4.Checked Then
-                                        txtimps = "%9%"
+                                        txtdelsalida = "%9%"
                                     End If
 
                                     Dim fsparam As New StreamWriter("C:\ult.param.txt", False, Encoding.GetEncoding(437))
                                     ' Same suffix as the first step. With contsal = "3" from the
                                     ' param file, this writes "%10%%11%4", so each restart moves
                                     ' to the next numbered output subfolder.
-                                    fsparam.WriteLine(TextBox1.Text & "%1%" & TextBox2.Text & "%2%" & TextBox4.Text & "%3%" & TextBox5.Text & "%4%" & TextBox3.Text & "%5%" & txtisch & txtispg & txtidspg & txtimps & "%10%%11%" & contsal + 1)
+                                    fsparam.WriteLine(TextBox1.Text & "%1%" & TextBox2.Text & "%2%" & TextBox4.Text & "%3%" & TextBox5.Text & "%4%" & TextBox3.Text & "%5%" & txtpausa & txtcomprime & txtdescomprime & txtdelsalida & "%10%%11%" & contsal + 1)
                                     fsparam.Flush()
                                     fsparam.Close()
                                     '''''''''''''''''''''''''''''''''''''' fin aqui
@@ -1178,26 +1178,26 @@ Public Class Form1
                 ' dir.txt exists but is empty, or its first line is empty. The settings are saved
                 ' without the %10% marker so that later starts do not resume, and the PC is shut
                 ' down rather than restarted.
-                Dim txtisch, txtispg, txtidspg, txtimps As String
-                txtisch = ""
-                txtispg = ""
-                txtidspg = ""
-                txtimps = ""
+                Dim txtpausa, txtcomprime, txtdescomprime, txtdelsalida As String
+                txtpausa = ""
+                txtcomprime = ""
+                txtdescomprime = ""
+                txtdelsalida = ""
                 If CheckBox1.Checked Then
-                    txtisch = "%6%"
+                    txtpausa = "%6%"
                 End If
                 If CheckBox2.Checked Then
-                    txtispg = "%7%"
+                    txtcomprime = "%7%"
                 End If
                 If CheckBox3.Checked Then
-                    txtidspg = "%8%"
+                    txtdescomprime = "%8%"
                 End If
                 If CheckBox4.Checked Then
-                    txtimps = "%9%"
+                    txtdelsalida = "%9%"
                 End If
 
                 Dim fs As New StreamWriter("C:\ult.param.txt", False, Encoding.GetEncoding(437))
-                fs.WriteLine(TextBox1.Text & "%1%" & TextBox2.Text & "%2%" & TextBox4.Text & "%3%" & TextBox5.Text & "%4%" & TextBox3.Text & "%5%" & txtisch & txtispg & txtidspg & txtimps)
+                fs.WriteLine(TextBox1.Text & "%1%" & TextBox2.Text & "%2%" & TextBox4.Text & "%3%" & TextBox5.Text & "%4%" & TextBox3.Text & "%5%" & txtpausa & txtcomprime & txtdescomprime & txtdelsalida)
                 fs.Flush()
                 fs.Close()
 
@@ -1209,26 +1209,26 @@ Public Class Form1
 
             ' Same as the empty-dir.txt case: with no C:\dir.txt, the settings are saved without
             ' the resume marker and the PC shuts down.
-            Dim txtisch, txtispg, txtidspg, txtimps As String
-            txtisch = ""
-            txtispg = ""
-            txtidspg = ""
-            txtimps = ""
+            Dim txtpausa, txtcomprime, txtdescomprime, txtdelsalida As String
+            txtpausa = ""
+            txtcomprime = ""
+            txtdescomprime = ""
+            txtdelsalida = ""
             If CheckBox1.Checked Then
-                txtisch = "%6%"
+                txtpausa = "%6%"
             End If
             If CheckBox2.Checked Then
-                txtispg = "%7%"
+                txtcomprime = "%7%"
             End If
             If CheckBox3.Checked Then
-                txtidspg = "%8%"
+                txtdescomprime = "%8%"
             End If
             If CheckBox4.Checked Then
-                txtimps = "%9%"
+                txtdelsalida = "%9%"
             End If
 
             Dim fs As New StreamWriter("C:\ult.param.txt", False, Encoding.GetEncoding(437))
-            fs.WriteLine(TextBox1.Text & "%1%" & TextBox2.Text & "%2%" & TextBox4.Text & "%3%" & TextBox5.Text & "%4%" & TextBox3.Text & "%5%" & txtisch & txtispg & txtidspg & txtimps)
+            fs.WriteLine(TextBox1.Text & "%1%" & TextBox2.Text & "%2%" & TextBox4.Text & "%3%" & TextBox5.Text & "%4%" & TextBox3.Text & "%5%" & txtpausa & txtcomprime & txtdescomprime & txtdelsalida)
             fs.Flush()
             fs.Close()
 

@@ -43,12 +43,12 @@ Public Class Form1
         Dim Carsalida As String
         Dim interr As Integer
         Dim Timetotal As Stopwatch
-        Dim Ejecutores As String()
+        Dim Tiempos As String()
         Dim patdirsa As String
 
         ' ReDim (200) gives indices 0 to 200, so there are 201 time slots to start with. The loops
         ' grow the array when there are more files.
-        ReDim Ejecutores(200)
+        ReDim Tiempos(200)
         interr = 0
         If TextBox1.Text <> "" Then
             If TextBox2.Text <> "" Then
@@ -162,8 +162,8 @@ Public Class Form1
                                         ' ElapsedMilliseconds / 1000 gives seconds, e.g. 2350 ms
                                         ' becomes 2.35. ToString uses the current culture's
                                         ' decimal separator.
-                                        If interr > UBound(Ejecutores) Then ReDim Preserve Ejecutores(interr)
-                                        Ejecutores(interr) = (calculo / 1000).ToString
+                                        If interr > UBound(Tiempos) Then ReDim Preserve Tiempos(interr)
+                                        Tiempos(interr) = (calculo / 1000).ToString
                                         interr = interr + 1
                                     End If
                                 Next
@@ -194,12 +194,12 @@ Public Class Form1
                                         ' the time of the Nth run only if the output folder holds
                                         ' exactly one file per input, listed in the same order. Extra
                                         ' output files get an empty time cell.
-                                        If interr > UBound(Ejecutores) Then ReDim Preserve Ejecutores(interr)
-                                        Inforesult = New String() {infil.Name.ToString, infil.Length.ToString, infil.Extension.ToString, Ejecutores(interr)}
+                                        If interr > UBound(Tiempos) Then ReDim Preserve Tiempos(interr)
+                                        Inforesult = New String() {infil.Name.ToString, infil.Length.ToString, infil.Extension.ToString, Tiempos(interr)}
                                         ''des salida en el datagrid
                                         DataGridView1.Rows.Add(Inforesult)
                                         ''des salida al archivo .txt
-                                        fso.WriteLine(infil.Name.ToString & "," & infil.Length.ToString & "," & infil.Extension.ToString & "," & Ejecutores(interr))
+                                        fso.WriteLine(infil.Name.ToString & "," & infil.Length.ToString & "," & infil.Extension.ToString & "," & Tiempos(interr))
                                         interr = interr + 1
                                     Next
                                     fso.Flush()
@@ -268,8 +268,8 @@ Public Class Form1
                                         WSshell.Run("C:\puntobats\Test.bat", 7, 1)
                                         Timetotal.Stop()
                                         Dim calculo As Double = Timetotal.ElapsedMilliseconds
-                                        If interr > UBound(Ejecutores) Then ReDim Preserve Ejecutores(interr)
-                                        Ejecutores(interr) = (calculo / 1000).ToString
+                                        If interr > UBound(Tiempos) Then ReDim Preserve Tiempos(interr)
+                                        Tiempos(interr) = (calculo / 1000).ToString
                                         interr = interr + 1
                                     End If
                                 Next
@@ -292,12 +292,12 @@ Public Class Form1
                                         Dim infil As New FileInfo(archsal)
                                         Dim fila As New DataGridViewRow
                                         Dim Inforesult As String()
-                                        If interr > UBound(Ejecutores) Then ReDim Preserve Ejecutores(interr)
-                                        Inforesult = New String() {infil.Name.ToString, infil.Length.ToString, infil.Extension.ToString, Ejecutores(interr)}
+                                        If interr > UBound(Tiempos) Then ReDim Preserve Tiempos(interr)
+                                        Inforesult = New String() {infil.Name.ToString, infil.Length.ToString, infil.Extension.ToString, Tiempos(interr)}
                                         ''salida en el datagrid
                                         DataGridView1.Rows.Add(Inforesult)
                                         ''salida en el archivo de resultados
-                                        fso.WriteLine(infil.Name.ToString & "," & infil.Length.ToString & "," & infil.Extension.ToString & "," & Ejecutores(interr))
+                                        fso.WriteLine(infil.Name.ToString & "," & infil.Length.ToString & "," & infil.Extension.ToString & "," & Tiempos(interr))
                                         interr = interr + 1
                                     Next
                                     fso.Flush()
@@ -487,10 +487,10 @@ Public Class Form1
         WSshell.Run("C:\puntobats\Test.bat", 7, 1)
         Timetotal.Stop()
         Dim calculo As Double = Timetotal.ElapsedMilliseconds
-        Dim Ejecutores As String()
-        Ejecutores = New String() {(calculo / 1000).ToString}
+        Dim Tiempos As String()
+        Tiempos = New String() {(calculo / 1000).ToString}
         ' A one-value array fills only the first grid column, so the time shows under "Nombre".
-        DataGridView1.Rows.Add(Ejecutores)
+        DataGridView1.Rows.Add(Tiempos)
 
     End Sub
 
@@ -506,10 +506,10 @@ Public Class Form1
         Dim Carsalida As String
         Dim interr As Integer
         Dim Timetotal As Stopwatch
-        Dim Ejecutores As String()
+        Dim Tiempos As String()
         Dim newdir As String
 
-        ReDim Ejecutores(200)
+        ReDim Tiempos(200)
         ''''''''''''''''' a partir de aqui '''''''''''''''''''''''''''''''''
         bandera = 0
         interr = 0
@@ -608,8 +608,8 @@ Public Class Form1
                                         WSshell.Run("C:\puntobats\Test.bat", 7, 1)
                                         Timetotal.Stop()
                                         Dim calculo As Double = Timetotal.ElapsedMilliseconds
-                                        If interr > UBound(Ejecutores) Then ReDim Preserve Ejecutores(interr)
-                                        Ejecutores(interr) = (calculo / 1000).ToString
+                                        If interr > UBound(Tiempos) Then ReDim Preserve Tiempos(interr)
+                                        Tiempos(interr) = (calculo / 1000).ToString
                                         interr = interr + 1
                                         WSshell = Nothing
                                     End If
@@ -639,12 +639,12 @@ Public Class Form1
                                         Dim infil As New FileInfo(archsal)
                                         Dim fila As New DataGridViewRow
                                         Dim Inforesult As String()
-                                        If interr > UBound(Ejecutores) Then ReDim Preserve Ejecutores(interr)
-                                        Inforesult = New String() {infil.Name.ToString, infil.Length.ToString, infil.Extension.ToString, Ejecutores(interr)}
+                                        If interr > UBound(Tiempos) Then ReDim Preserve Tiempos(interr)
+                                        Inforesult = New String() {infil.Name.ToString, infil.Length.ToString, infil.Extension.ToString, Tiempos(interr)}
                                         ''des salida en el datagrid
                                         DataGridView1.Rows.Add(Inforesult)
                                         ''des salida al archivo .txt
-                                        fso.WriteLine(infil.Name.ToString & "," & infil.Length.ToString & "," & infil.Extension.ToString & "," & Ejecutores(interr))
+                                        fso.WriteLine(infil.Name.ToString & "," & infil.Length.ToString & "," & infil.Extension.ToString & "," & Tiempos(interr))
                                         interr = interr + 1
                                     Next
                                     fso.Close()
@@ -727,8 +727,8 @@ Public Class Form1
                                         WSshell.Run("C:\puntobats\Test.bat", 7, 1)
                                         Timetotal.Stop()
                                         Dim calculo As Double = Timetotal.ElapsedMilliseconds
-                                        If interr > UBound(Ejecutores) Then ReDim Preserve Ejecutores(interr)
-                                        Ejecutores(interr) = (calculo / 1000).ToString
+                                        If interr > UBound(Tiempos) Then ReDim Preserve Tiempos(interr)
+                                        Tiempos(interr) = (calculo / 1000).ToString
                                         interr = interr + 1
                                         WSshell = Nothing
                                     End If
@@ -756,12 +756,12 @@ Public Class Form1
                                         Dim infil As New FileInfo(archsal)
                                         Dim fila As New DataGridViewRow
                                         Dim Inforesult As String()
-                                        If interr > UBound(Ejecutores) Then ReDim Preserve Ejecutores(interr)
-                                        Inforesult = New String() {infil.Name.ToString, infil.Length.ToString, infil.Extension.ToString, Ejecutores(interr)}
+                                        If interr > UBound(Tiempos) Then ReDim Preserve Tiempos(interr)
+                                        Inforesult = New String() {infil.Name.ToString, infil.Length.ToString, infil.Extension.ToString, Tiempos(interr)}
                                         ''salida en el datagrid
                                         DataGridView1.Rows.Add(Inforesult)
                                         ''salida en el archivo de resultados
-                                        fso.WriteLine(infil.Name.ToString & "," & infil.Length.ToString & "," & infil.Extension.ToString & "," & Ejecutores(interr))
+                                        fso.WriteLine(infil.Name.ToString & "," & infil.Length.ToString & "," & infil.Extension.ToString & "," & Tiempos(interr))
                                         interr = interr + 1
                                     Next
                                     fso.Close()
@@ -857,10 +857,10 @@ Public Class Form1
                 Dim Carsalida As String
                 Dim interr As Integer
                 Dim Timetotal As Stopwatch
-                Dim Ejecutores As String()
+                Dim Tiempos As String()
                 Dim newdir As String
 
-                ReDim Ejecutores(200)
+                ReDim Tiempos(200)
                 ''''''''''''''''' a partir de aqui '''''''''''''''''''''''''''''''''
                 bandera = 0
                 interr = 0
@@ -960,8 +960,8 @@ Public Class Form1
                                                     WSshell.Run("C:\puntobats\Test.bat", 7, 1)
                                                     Timetotal.Stop()
                                                     Dim calculo As Double = Timetotal.ElapsedMilliseconds
-                                                    If interr > UBound(Ejecutores) Then ReDim Preserve Ejecutores(interr)
-                                                    Ejecutores(interr) = (calculo / 1000).ToString
+                                                    If interr > UBound(Tiempos) Then ReDim Preserve Tiempos(interr)
+                                                    Tiempos(interr) = (calculo / 1000).ToString
                                                     interr = interr + 1
                                                     WSshell = Nothing
                                                 End If
@@ -995,12 +995,12 @@ Public Class Form1
                                                     Dim infil As New FileInfo(archsal)
                                                     Dim fila As New DataGridViewRow
                                                     Dim Inforesult As String()
-                                                    If interr > UBound(Ejecutores) Then ReDim Preserve Ejecutores(interr)
-                                                    Inforesult = New String() {infil.Name.ToString, infil.Length.ToString, infil.Extension.ToString, Ejecutores(interr)}
+                                                    If interr > UBound(Tiempos) Then ReDim Preserve Tiempos(interr)
+                                                    Inforesult = New String() {infil.Name.ToString, infil.Length.ToString, infil.Extension.ToString, Tiempos(interr)}
                                                     ''des salida en el datagrid
                                                     DataGridView1.Rows.Add(Inforesult)
                                                     ''des salida al archivo .txt
-                                                    fso.WriteLine(infil.Name.ToString & "," & infil.Length.ToString & "," & infil.Extension.ToString & "," & Ejecutores(interr))
+                                                    fso.WriteLine(infil.Name.ToString & "," & infil.Length.ToString & "," & infil.Extension.ToString & "," & Tiempos(interr))
                                                     interr = interr + 1
                                                 Next
                                                 fso.Close()
@@ -1066,8 +1066,8 @@ Public Class Form1
                                                     WSshell.Run("C:\puntobats\Test.bat", 7, 1)
                                                     Timetotal.Stop()
                                                     Dim calculo As Double = Timetotal.ElapsedMilliseconds
-                                                    If interr > UBound(Ejecutores) Then ReDim Preserve Ejecutores(interr)
-                                                    Ejecutores(interr) = (calculo / 1000).ToString
+                                                    If interr > UBound(Tiempos) Then ReDim Preserve Tiempos(interr)
+                                                    Tiempos(interr) = (calculo / 1000).ToString
                                                     interr = interr + 1
                                                     WSshell = Nothing
                                                 End If
@@ -1094,12 +1094,12 @@ Public Class Form1
                                                     Dim infil As New FileInfo(archsal)
                                                     Dim fila As New DataGridViewRow
                                                     Dim Inforesult As String()
-                                                    If interr > UBound(Ejecutores) Then ReDim Preserve Ejecutores(interr)
-                                                    Inforesult = New String() {infil.Name.ToString, infil.Length.ToString, infil.Extension.ToString, Ejecutores(interr)}
+                                                    If interr > UBound(Tiempos) Then ReDim Preserve Tiempos(interr)
+                                                    Inforesult = New String() {infil.Name.ToString, infil.Length.ToString, infil.Extension.ToString, Tiempos(interr)}
                                                     ''salida en el datagrid
                                                     DataGridView1.Rows.Add(Inforesult)
                                                     ''salida en el archivo de resultados
-                                                    fso.WriteLine(infil.Name.ToString & "," & infil.Length.ToString & "," & infil.Extension.ToString & "," & Ejecutores(interr))
+                                                    fso.WriteLine(infil.Name.ToString & "," & infil.Length.ToString & "," & infil.Extension.ToString & "," & Tiempos(interr))
                                                     interr = interr + 1
                                                 Next
                                                 fso.Close()

@@ -546,8 +546,7 @@ Public Class Form1
                                 Dim swscr As New StreamWriter("C:\puntobats\del.bat", False, Encoding.GetEncoding(437))
                                 ' Builds a line such as: del "E:\out"\3\*.* /Q. This empties only
                                 ' the numbered subfolder for this step.
-                                Dim txtdel As String() = New String() {"del " & Chr(34), TextBox4.Text, Chr(34) & "\", contsal, "\*.* /Q"}
-                                swscr.WriteLine(String.Concat(txtdel))
+                                swscr.WriteLine("del " & Chr(34) & TextBox4.Text & Chr(34) & "\" & contsal & "\*.* /Q")
                                 swscr.Flush()
                                 swscr.Dispose()
                                 swscr.Close()
@@ -624,8 +623,7 @@ Public Class Form1
                             ''''''''''''''''rellenamos el datagrid y el fichero de resultados''''''''''''''''''''''''''''''
                             Try
                                 interr = 0
-                                Dim resultadostra As String() = New String() {"C:\Resultados\comprime ", Now.TimeOfDay.Hours.ToString, "-", Now.TimeOfDay.Minutes.ToString, "-", Now.TimeOfDay.Seconds.ToString, ".txt"}
-                                Using fso As New StreamWriter(String.Concat(resultadostra), False, Encoding.GetEncoding(437))
+                                Using fso As New StreamWriter("C:\Resultados\comprime " & Now.TimeOfDay.Hours & "-" & Now.TimeOfDay.Minutes & "-" & Now.TimeOfDay.Seconds & ".txt", False, Encoding.GetEncoding(437))
 
                                     If CheckBox2.Checked = True Then
                                         fso.WriteLine("--------")
@@ -669,8 +667,7 @@ Public Class Form1
                             ''''''  ''  ''  '   ''  ''
                             If CheckBox4.Checked = True Then
                                 Dim swscr As New StreamWriter("C:\puntobats\del.bat", False, Encoding.GetEncoding(437))
-                                Dim txtdel As String() = New String() {"del " & Chr(34), TextBox4.Text, Chr(34) & "\", contsal, "\*.* /Q"}
-                                swscr.WriteLine(String.Concat(txtdel))
+                                swscr.WriteLine("del " & Chr(34) & TextBox4.Text & Chr(34) & "\" & contsal & "\*.* /Q")
                                 swscr.Flush()
                                 swscr.Dispose()
                                 swscr.Close()
@@ -742,8 +739,7 @@ Public Class Form1
                             ''''''''''''''''''''''rellenamos el datagrid y el fichero de resultados
                             Try
                                 interr = 0
-                                Dim resultadostra As String() = New String() {"C:\Resultados\" & "descomprime ", Now.TimeOfDay.Hours.ToString, "-", Now.TimeOfDay.Minutes.ToString, "-", Now.TimeOfDay.Seconds.ToString, ".txt"}
-                                Using fso As New StreamWriter(String.Concat(resultadostra), False, Encoding.GetEncoding(437))
+                                Using fso As New StreamWriter("C:\Resultados\descomprime " & Now.TimeOfDay.Hours & "-" & Now.TimeOfDay.Minutes & "-" & Now.TimeOfDay.Seconds & ".txt", False, Encoding.GetEncoding(437))
                                     If CheckBox3.Checked = True Then
                                         fso.WriteLine("--------")
                                         fso.WriteLine("descomprime")
@@ -916,8 +912,7 @@ Public Class Form1
                                         ''''''  ''  ''  '   ''  '' inicio de la parte fijadora
                                         If CheckBox4.Checked = True Then
                                             Dim swscr As New StreamWriter("C:\puntobats\del.bat", False, Encoding.GetEncoding(437))
-                                            Dim txtdel As String() = New String() {"del " & Chr(34), TextBox4.Text, Chr(34) & "\", contsal, "\*.* /Q"}
-                                            swscr.WriteLine(String.Concat(txtdel))
+                                            swscr.WriteLine("del " & Chr(34) & TextBox4.Text & Chr(34) & "\" & contsal & "\*.* /Q")
                                             swscr.Flush()
                                             swscr.Dispose()
                                             swscr.Close()
@@ -977,8 +972,7 @@ Public Class Form1
                                             ' 14:05:09 gives "comprime 14-5-9.txt". A run at the
                                             ' same second on another day overwrites it, and
                                             ' C:\Resultados must already exist.
-                                            Dim resultadostra As String() = New String() {"C:\Resultados\comprime ", Now.TimeOfDay.Hours.ToString, "-", Now.TimeOfDay.Minutes.ToString, "-", Now.TimeOfDay.Seconds.ToString, ".txt"}
-                                            Using fso As New StreamWriter(String.Concat(resultadostra), False, Encoding.GetEncoding(437))
+                                            Using fso As New StreamWriter("C:\Resultados\comprime " & Now.TimeOfDay.Hours & "-" & Now.TimeOfDay.Minutes & "-" & Now.TimeOfDay.Seconds & ".txt", False, Encoding.GetEncoding(437))
 
                                                 If CheckBox2.Checked = True Then
                                                     fso.WriteLine("--------")
@@ -1023,8 +1017,7 @@ Public Class Form1
                                         ''''''  ''  ''  '   ''  '' inicio de la parte fijadora
                                         If CheckBox4.Checked = True Then
                                             Dim swscr As New StreamWriter("C:\puntobats\del.bat", False, Encoding.GetEncoding(437))
-                                            Dim txtdel As String() = New String() {"del " & Chr(34), TextBox4.Text, Chr(34) & "\", contsal, "\*.* /Q"}
-                                            swscr.WriteLine(String.Concat(txtdel))
+                                            swscr.WriteLine("del " & Chr(34) & TextBox4.Text & Chr(34) & "\" & contsal & "\*.* /Q")
                                             swscr.Flush()
                                             swscr.Dispose()
                                             swscr.Close()
@@ -1080,8 +1073,7 @@ Public Class Form1
                                         ' ''''''''''''''' '' '' '' ''''''''''
                                         Try
                                             interr = 0
-                                            Dim resultadostra As String() = New String() {"C:\Resultados\" & "descomprime ", Now.TimeOfDay.Hours.ToString, "-", Now.TimeOfDay.Minutes.ToString, "-", Now.TimeOfDay.Seconds.ToString, ".txt"}
-                                            Using fso As New StreamWriter(String.Concat(resultadostra), False, Encoding.GetEncoding(437))
+                                            Using fso As New StreamWriter("C:\Resultados\descomprime " & Now.TimeOfDay.Hours & "-" & Now.TimeOfDay.Minutes & "-" & Now.TimeOfDay.Seconds & ".txt", False, Encoding.GetEncoding(437))
                                                 If CheckBox3.Checked = True Then
                                                     fso.WriteLine("--------")
                                                     fso.WriteLine("descomprime")

@@ -37,14 +37,13 @@ Public Class Form1
     End Sub
 
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
-        Dim txtsalida, txtsalida_del, txtsalida_Test, Rtextbox, txtbat As String
-        Dim Carcompresor, comilla, InfileP, OutFileP As String
+        Dim txtsalida, txtsalida_Test, Rtextbox, txtbat As String
+        Dim Carcompresor, InfileP, OutFileP As String
         Dim Carorigen As String
         Dim Carsalida As String
         Dim interr As Integer
         Dim Timetotal As Stopwatch
         Dim Tiempos As String()
-        Dim patdirsa As String
 
         ' ReDim (200) gives indices 0 to 200, so there are 201 time slots to start with. The loops
         ' grow the array when there are more files.
@@ -188,7 +187,6 @@ Public Class Form1
                                     ' shown are those of the files the codec wrote.
                                     For Each archsal As String In Directory.GetFiles(TextBox4.Text, Carsalida, SearchOption.TopDirectoryOnly)
                                         Dim infil As New FileInfo(archsal)
-                                        Dim fila As New DataGridViewRow
                                         Dim Inforesult As String()
                                         ' Times are matched to output files by position. Row N gets
                                         ' the time of the Nth run only if the output folder holds
@@ -290,7 +288,6 @@ Public Class Form1
 
                                     For Each archsal As String In Directory.GetFiles(TextBox4.Text, Carsalida, SearchOption.TopDirectoryOnly)
                                         Dim infil As New FileInfo(archsal)
-                                        Dim fila As New DataGridViewRow
                                         Dim Inforesult As String()
                                         If interr > UBound(Tiempos) Then ReDim Preserve Tiempos(interr)
                                         Inforesult = New String() {infil.Name.ToString, infil.Length.ToString, infil.Extension.ToString, Tiempos(interr)}
@@ -404,7 +401,6 @@ Public Class Form1
         If Dir("C:\ult.param.txt") <> Nothing Then
             Dim sr As New StreamReader("C:\ult.param.txt", Encoding.GetEncoding(437))
             Dim symbolos As String
-            Dim cont As Integer
             symbolos = sr.ReadLine
             sr.Dispose()
             sr.Close()
@@ -500,8 +496,8 @@ Public Class Form1
     ''' </summary>
     Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
         ''trabajar con directorios abajo'''
-        Dim txtsalida, txtsalida_del, txtsalida_Test, Rtextbox, txtbat As String
-        Dim Carcompresor, comilla, InfileP, OutFileP As String
+        Dim txtsalida, txtsalida_Test, Rtextbox, txtbat As String
+        Dim Carcompresor, InfileP, OutFileP As String
         Dim Carorigen As String
         Dim Carsalida As String
         Dim interr As Integer
@@ -635,7 +631,6 @@ Public Class Form1
 
                                     For Each archsal As String In Directory.GetFiles(TextBox4.Text & "\" & contsal, Carsalida, SearchOption.TopDirectoryOnly)
                                         Dim infil As New FileInfo(archsal)
-                                        Dim fila As New DataGridViewRow
                                         Dim Inforesult As String()
                                         If interr > UBound(Tiempos) Then ReDim Preserve Tiempos(interr)
                                         Inforesult = New String() {infil.Name.ToString, infil.Length.ToString, infil.Extension.ToString, Tiempos(interr)}
@@ -750,7 +745,6 @@ Public Class Form1
 
                                     For Each archsal As String In Directory.GetFiles(TextBox4.Text & "\" & contsal, Carsalida, SearchOption.TopDirectoryOnly)
                                         Dim infil As New FileInfo(archsal)
-                                        Dim fila As New DataGridViewRow
                                         Dim Inforesult As String()
                                         If interr > UBound(Tiempos) Then ReDim Preserve Tiempos(interr)
                                         Inforesult = New String() {infil.Name.ToString, infil.Length.ToString, infil.Extension.ToString, Tiempos(interr)}
@@ -847,8 +841,8 @@ Public Class Form1
             ' ReadLine returns Nothing on an empty file. Because of VB's Nothing-as-"" comparison,
             ' an empty first line also fails this test.
             If esperadire <> Nothing Then
-                Dim txtsalida, txtsalida_del, txtsalida_Test, Rtextbox, txtbat As String
-                Dim Carcompresor, comilla, InfileP, OutFileP As String
+                Dim txtsalida, txtsalida_Test, Rtextbox, txtbat As String
+                Dim Carcompresor, InfileP, OutFileP As String
                 Dim Carorigen As String
                 Dim Carsalida As String
                 Dim interr As Integer
@@ -987,7 +981,6 @@ Public Class Form1
                                                 ' message is shown.
                                                 For Each archsal As String In Directory.GetFiles(TextBox4.Text & "\" & contsal, Carsalida, SearchOption.TopDirectoryOnly)
                                                     Dim infil As New FileInfo(archsal)
-                                                    Dim fila As New DataGridViewRow
                                                     Dim Inforesult As String()
                                                     If interr > UBound(Tiempos) Then ReDim Preserve Tiempos(interr)
                                                     Inforesult = New String() {infil.Name.ToString, infil.Length.ToString, infil.Extension.ToString, Tiempos(interr)}
@@ -1084,7 +1077,6 @@ Public Class Form1
 
                                                 For Each archsal As String In Directory.GetFiles(TextBox4.Text & "\" & contsal, Carsalida, SearchOption.TopDirectoryOnly)
                                                     Dim infil As New FileInfo(archsal)
-                                                    Dim fila As New DataGridViewRow
                                                     Dim Inforesult As String()
                                                     If interr > UBound(Tiempos) Then ReDim Preserve Tiempos(interr)
                                                     Inforesult = New String() {infil.Name.ToString, infil.Length.ToString, infil.Extension.ToString, Tiempos(interr)}

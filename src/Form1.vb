@@ -506,7 +506,6 @@ Public Class Form1
         Dim newdir As String
 
         ReDim Tiempos(200)
-        ''''''''''''''''' a partir de aqui '''''''''''''''''''''''''''''''''
         bandera = 0
         interr = 0
         ' Starts the chain at subfolder 1. contsal is a String, so 1 is stored as "1".
@@ -552,7 +551,6 @@ Public Class Form1
                                 WSshell.Run("C:\puntobats\del.bat", 7, 1)
                                 WSshell = Nothing
                             End If
-                            ''''' '''''  ' ''' ''''''''' nuevo
                             Dim buscardir As New StreamWriter("C:\dir.txt", False, Encoding.GetEncoding(437))
                             Dim primerdir As Boolean = False
                             ' Every nested folder is listed, but only the first one is kept and
@@ -672,7 +670,6 @@ Public Class Form1
                                 WSshell.Run("C:\puntobats\del.bat", 7, 1)
                                 WSshell = Nothing
                             End If
-                            ''''' '''''  ' ''' ''''''''' nuevo
                             Dim buscardir As New StreamWriter("C:\dir.txt", False, Encoding.GetEncoding(437))
                             Dim primerdir As Boolean = False
                             For Each directorio As String In My.Computer.FileSystem.GetDirectories(TextBox1.Text, FileIO.SearchOption.SearchAllSubDirectories)
@@ -775,7 +772,6 @@ Public Class Form1
                         Application.DoEvents()
                         bandera = 0
 
-                        'a partir de aqui preparacion y inicio de test
                         Dim txtpausa, txtcomprime, txtdescomprime, txtdelsalida As String
                         txtpausa = ""
                         txtcomprime = ""
@@ -851,7 +847,6 @@ Public Class Form1
                 Dim newdir As String
 
                 ReDim Tiempos(200)
-                ''''''''''''''''' a partir de aqui '''''''''''''''''''''''''''''''''
                 bandera = 0
                 interr = 0
                 newdir = ""
@@ -882,7 +877,6 @@ Public Class Form1
                                 buscardir.Close()
                                 ' An empty newdir means no later folder was found.
                                 If newdir <> "" Then
-                                    '''''''''''''''''''''''''''''''''''''' inicio aqui
                                     ''''''''''''''''''''''''''''''''''''''''comprimir'''''''''''''''''''''''''''''''''''''''
                                     If CheckBox2.Checked = True Then
                                         Carcompresor = TextBox2.Text.Substring(0, 2)
@@ -903,7 +897,6 @@ Public Class Form1
 
                                         Carorigen = "*.wav"
                                         Carsalida = "*." & TextBox5.Text
-                                        ''''''  ''  ''  '   ''  '' inicio de la parte fijadora
                                         If CheckBox4.Checked = True Then
                                             Dim swscr As New StreamWriter("C:\puntobats\del.bat", False, Encoding.GetEncoding(437))
                                             swscr.WriteLine("del " & Chr(34) & TextBox4.Text & Chr(34) & "\" & contsal & "\*.* /Q")
@@ -1007,7 +1000,6 @@ Public Class Form1
 
                                         Carsalida = "*.wav"
                                         Carorigen = "*." & TextBox5.Text
-                                        ''''''  ''  ''  '   ''  '' inicio de la parte fijadora
                                         If CheckBox4.Checked = True Then
                                             Dim swscr As New StreamWriter("C:\puntobats\del.bat", False, Encoding.GetEncoding(437))
                                             swscr.WriteLine("del " & Chr(34) & TextBox4.Text & Chr(34) & "\" & contsal & "\*.* /Q")
@@ -1118,7 +1110,6 @@ Public Class Form1
                                     fsparam.WriteLine(TextBox1.Text & "%1%" & TextBox2.Text & "%2%" & TextBox4.Text & "%3%" & TextBox5.Text & "%4%" & TextBox3.Text & "%5%" & txtpausa & txtcomprime & txtdescomprime & txtdelsalida & "%10%%11%" & contsal + 1)
                                     fsparam.Flush()
                                     fsparam.Close()
-                                    '''''''''''''''''''''''''''''''''''''' fin aqui
                                     guar10 = "%10%%11%" & CStr(contsal + 1)
                                     ' Requests the restart that starts the next folder step. It
                                     ' runs only when a folder was found.
